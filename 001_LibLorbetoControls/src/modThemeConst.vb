@@ -10,7 +10,7 @@ Public Module modThemeConst
     Public DefaultFormBG As Color = SystemColors.Control
     Public DefaultFieldBG As Color = SystemColors.Window
 
-    Public DefaultControlBG As Color = SystemColors.ButtonFace
+    Public DefaultControlBG As Color = SystemColors.Control
     Public DefaultControlFG As Color = SystemColors.ControlText
 
     Public DefaultTabBG As Color = SystemColors.ButtonFace

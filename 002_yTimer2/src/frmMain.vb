@@ -156,6 +156,7 @@ Partial Friend Class frmMain
             TimerUpdate.Start()
 
             TimerClock.Start()
+            TimerSave.Start()
         Catch ex As Exception
             cLog.AddAction(ex, Reflection.MethodBase.GetCurrentMethod())
         End Try
@@ -548,6 +549,13 @@ Partial Friend Class frmMain
         tssStatus.Text = VersionString & " is available. Click here for details."
     End Sub
 
+    ''' <summary>
+    ''' After the silent check the status bar offers the details; a click runs the check with its window.
+    ''' </summary>
+    Private Sub tssStatus_Click(sender As Object, e As EventArgs) Handles tssStatus.Click
+        CheckForUpdate(False, False)
+    End Sub
+
     Public Sub Updater_Finished() Handles Updater.Finished
         cLog.AddAction("Updater has finished.")
     End Sub
@@ -615,6 +623,12 @@ Partial Friend Class frmMain
             txtFileToRun.Visible = False
             cmdChooseFile.Visible = False
         End If
+    End Sub
+
+    Private Sub cmdChooseFile_Click(sender As Object, e As EventArgs) Handles cmdChooseFile.Click
+        Dim Dlg As New OpenFileDialog
+
+        If Dlg.ShowDialog(Me) = DialogResult.OK Then txtFileToRun.Text = Dlg.FileName
     End Sub
 
     Private Sub RadioCountdown_CheckedChanged(sender As Object, e As EventArgs) Handles optCountdown.CheckedChanged
