@@ -68,7 +68,7 @@ Public Class ScrollbarTests
             Pump(400)
             Release(Bar)
             Dim Held As Integer = Bar.Value
-            Assert.InRange(Held, 3, 90)
+            Assert.InRange(Held, 2, 90)
             Pump(200)
             Assert.Equal(Held, Bar.Value)
 

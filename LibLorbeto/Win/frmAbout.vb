@@ -14,8 +14,11 @@ Public Class frmAbout
     Private cmdOK As New Button
     Private pnlLayout As New FlowLayoutPanel
 
+    ''' <summary>
+    ''' The program is the entry assembly or, where a host runs it, the assembly that opens this.
+    ''' </summary>
     Public Sub New()
-        Dim Info As New AssemblyInfo(Reflection.Assembly.GetEntryAssembly())
+        Dim Info As New AssemblyInfo(If(Reflection.Assembly.GetEntryAssembly(), Reflection.Assembly.GetCallingAssembly()))
 
         Text = "About " & Info.ProductName
         FormBorderStyle = FormBorderStyle.FixedDialog
