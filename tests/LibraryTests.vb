@@ -146,4 +146,17 @@ Public Class LibraryTests
     Public Sub DarkenScalesTheChannelsAndKeepsAlpha()
         Assert.Equal(Color.FromArgb(90, 80, 160, 200), cColours.modColours.Darken(Color.FromArgb(90, 100, 200, 250), 20))
     End Sub
+
+    <Fact>
+    Public Sub SettingsFolderIsTheProgramsOwnWhenItsIniStandsThere()
+        Dim Beside As String = Path.Combine(App.App.Path, "PortableTest.ini")
+
+        Assert.Equal(Path.Combine(Environment.GetFolderPath(Environment.SpecialFolder.ApplicationData), "PortableTest"), cSettingsW.AutoSettingsFolder("PortableTest.ini"))
+        File.WriteAllText(Beside, "")
+        Try
+            Assert.Equal(App.App.Path, cSettingsW.AutoSettingsFolder("PortableTest.ini"))
+        Finally
+            File.Delete(Beside)
+        End Try
+    End Sub
 End Class
