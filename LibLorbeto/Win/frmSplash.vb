@@ -12,7 +12,6 @@ Public Class frmSplash
         FormBorderStyle = FormBorderStyle.None
         StartPosition = FormStartPosition.CenterScreen
         ShowInTaskbar = False
-        TopMost = True
 
         picSplash.Image = Splash
         picSplash.Dock = DockStyle.Fill
