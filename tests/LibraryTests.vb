@@ -123,6 +123,7 @@ Public Class LibraryTests
     <Fact>
     Public Sub LogKeepsActionsUntilWrittenAndWritesErrorsAtOnce()
         Dim LogFile As String = Path.GetTempFileName
+        cLog.WriteActionsToLog(vbCrLf)
         cLog.OverrideLogFilename(LogFile)
 
         cLog.AddAction("waiting")
