@@ -121,6 +121,27 @@ Public Class MainFormTests
     End Sub
 
     <Fact>
+    Public Sub ApplyAddsANewAlarmThatRunsAnotherTimer()
+        Dim Data As String = NewDataFolder()
+        Dim F As frmMain = StartMain()
+        Try
+            F.cmd30s.PerformClick()
+            F.cmdNew.PerformClick()
+            F.txtDesc.Text = "Brew"
+            F.txtSeconds.Text = "3"
+            F.chkOtherTimer.Checked = True
+            F.cmbAllTimers.SelectedIndex = 0
+            Dim Messages = Answering("OK", Sub() F.cmdSave.PerformClick())
+
+            Assert.Empty(Messages)
+            Assert.Equal(1, cAlarms.Alarm("2").RunOtherID)
+            Assert.Contains("<RunOtherID>1</RunOtherID>", File.ReadAllText(Path.Combine(Data, "Alarms.xml")))
+        Finally
+            StopMain(F)
+        End Try
+    End Sub
+
+    <Fact>
     Public Sub ListRowsLoadCopyDeletePauseAndStop()
         Dim Data As String = NewDataFolder()
         SaveAlarms(Data, New clsAlarm With {.Title = "Soup", .Running = True, .EndTime = Now.AddHours(1), .Hours = 1},

@@ -60,6 +60,19 @@ Public Class ScrollbarTests
     End Sub
 
     <Fact>
+    Public Sub PressingTheThumbNearItsEndDoesNotPage()
+        For Each Way In {Orientation.Vertical, Orientation.Horizontal}
+            Using F As New Form
+                Dim Bar As SJScrollbar = ShowBar(F, Way)
+                ' At Value 0 the 56 px thumb runs from 17 to 73, so 67 is on it.
+                If Way = Orientation.Vertical Then Press(Bar, 8, 67) Else Press(Bar, 67, 8)
+                Release(Bar)
+                Assert.Equal(0, Bar.Value)
+            End Using
+        Next Way
+    End Sub
+
+    <Fact>
     Public Sub HoldingRepeatsUntilReleaseAndAManualRepeatOutlivesFocus()
         Using F As New Form
             Dim Bar As SJScrollbar = ShowBar(F, Orientation.Vertical)

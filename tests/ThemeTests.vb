@@ -72,6 +72,14 @@ Public Class ThemeTests
     End Sub
 
     <Fact>
+    Public Sub CustomColourIsOneOfTheCustomColours()
+        Dim T As New clsThemeNew With {.CustomColours = {1, 2, 3}}
+        T(2) = 99
+        Assert.Equal({1, 99, 3}, T.CustomColours)
+        Assert.Equal(3, T(3))
+    End Sub
+
+    <Fact>
     Public Sub ResetRestoresDefaultsAndRecolouredListItems()
         Using F As New Form
             Dim Lvw As New ListView

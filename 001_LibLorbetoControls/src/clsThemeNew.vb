@@ -113,10 +113,10 @@ Public Class clsThemeNew
 
     Default Public Property CustomColour(Index As Integer) As Integer
         Get
-            Return Fields.Int("CustomColour" & Index)
+            Return Fields.Int("Custom" & Index)
         End Get
         Set(value As Integer)
-            Fields.Int("CustomColour" & Index) = value
+            Fields.Int("Custom" & Index) = value
         End Set
     End Property
 

@@ -781,7 +781,7 @@ Partial Friend Class frmMain
         If chkOtherTimer.Checked = True Then
             If cmbAllTimers.SelectedIndex >= 0 Then
                 Alarm.RunOtherID = DirectCast(cmbAllTimers.SelectedItem, clsAlarm).ID
-                If Alarm.RunOtherID = Alarm.ID Then
+                If CStr(Alarm.RunOtherID) = Alarm.ID Then
                     'Do not allow repeat timers on themselves
                     Alarm.Repeat = False
                 End If

@@ -630,7 +630,7 @@ Public Class SJScrollbar
             ArrowUpRect = New Rectangle(New Point(1, 0), New Size(UpArrowImage.Width, UpArrowImage.Height))
             ArrowDownRect = New Rectangle(New Point(1, UpArrowImage.Height + TrackHeight), New Size(UpArrowImage.Width, UpArrowImage.Height))
             CoverUpRect = New Rectangle(New Point(1, UpArrowImage.Height), New Size(UpArrowImage.Width, mvarThumbTop))
-            CoverDownRect = New Rectangle(New Point(1, mvarThumbTop + GetThumbHeight()), New Size(UpArrowImage.Width, ArrowDownRect.Top))
+            CoverDownRect = New Rectangle(New Point(1, mvarThumbTop + UpArrowImage.Height + GetThumbHeight()), New Size(UpArrowImage.Width, ArrowDownRect.Top))
 
             If ArrowUpRect.Contains(pos) Then
                 ' PerformChange returns True only when the value moved, so holding an arrow at
@@ -675,7 +675,7 @@ Public Class SJScrollbar
             ArrowLeftRect = New Rectangle(New Point(0, 1), New Size(LeftArrowImage.Width, LeftArrowImage.Height))
             ArrowRightRect = New Rectangle(New Point(LeftArrowImage.Width + TrackWidth, 1), New Size(LeftArrowImage.Width, LeftArrowImage.Height))
             CoverLeftRect = New Rectangle(New Point(LeftArrowImage.Width, 1), New Size(mvarThumbLeft, LeftArrowImage.Height))
-            CoverRightRect = New Rectangle(New Point(mvarThumbLeft + GetThumbWidth(), 1), New Size(ArrowRightRect.Left, LeftArrowImage.Height))
+            CoverRightRect = New Rectangle(New Point(mvarThumbLeft + LeftArrowImage.Width + GetThumbWidth(), 1), New Size(ArrowRightRect.Left, LeftArrowImage.Height))
             If ArrowLeftRect.Contains(pos) Then
                 If PerformChange(ArrowDirection.Left, SmallChange) = True Then StartRepeatTimer(ArrowDirection.Left, SmallChange)
             ElseIf ArrowRightRect.Contains(pos) Then
