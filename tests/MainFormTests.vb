@@ -181,6 +181,9 @@ Public Class MainFormTests
             F.cmdStop.PerformClick()
             Assert.False(cAlarms.Alarm("1").Running)
             Assert.Equal({"Soup", "Bread"}, Rows(F, "lvgInactive"))
+            ' The rebuilt list has no focused row.
+            F.ListAlarms.Items("2").Selected = True
+            Assert.True(F.cmdPause.Enabled)
         Finally
             StopMain(F)
         End Try
@@ -213,6 +216,26 @@ Public Class MainFormTests
             Pump(100)
             Assert.True(cAlarms.Alarm("2").Running)
             Assert.InRange((cAlarms.Alarm("2").EndTime - Now).TotalSeconds, 28, 30)
+        Finally
+            StopMain(F)
+        End Try
+    End Sub
+
+    <Fact>
+    Public Sub AChainedTimerDeletedWhileTheMessageIsOpenIsLeftOut()
+        Dim Data As String = NewDataFolder()
+        SaveAlarms(Data, New clsAlarm With {.Title = "Brew", .Running = True, .EndTime = Now.AddSeconds(1), .RunOtherID = 2},
+                         New clsAlarm With {.Title = "Next", .Seconds = 30})
+        Dim F As frmMain = StartMain()
+        Try
+            Pump(1500)
+            F.ListAlarms.Items("2").Focused = True
+            F.ListAlarms.Items("2").Selected = True
+            Answering("Yes", Sub() F.cmdDelete.PerformClick())
+            Application.OpenForms.OfType(Of frmMessage).Single.cmdOK.PerformClick()
+            Pump(100)
+            Assert.Equal({"Brew"}, Titles)
+            Assert.True(F.TimerClock.Enabled)
         Finally
             StopMain(F)
         End Try
@@ -252,6 +275,7 @@ Public Class MainFormTests
             Assert.Equal(Saved, cAlarms.Alarm("1").DataAsXML)
             Assert.Equal("Dentist & <Co> ""at 3""", cAlarms.Alarm("1").Title)
             Assert.Equal("77", F.txtInstantSeconds.Text)
+            Assert.Equal("8", F.txtInstantMinutes.Text)
         Finally
             StopMain(F)
         End Try

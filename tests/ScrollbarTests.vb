@@ -128,6 +128,15 @@ Public Class ScrollbarTests
         Assert.Equal(5, Bar.Value)
         Bar.Value = 500
         Assert.Equal(200 - (20 - 2), Bar.Value)
+
+        Using F As New Form
+            Bar = ShowBar(F, Orientation.Vertical)
+            Bar.Minimum = 5
+            Bar.Value = 5
+            Press(Bar, 8, 5)                   ' up arrow, already at Minimum
+            Release(Bar)
+            Assert.Equal(5, Bar.Value)
+        End Using
     End Sub
 
     <Fact>

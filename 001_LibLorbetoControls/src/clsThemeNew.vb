@@ -326,24 +326,30 @@ Public Class clsThemeNew
             Dim R As Rectangle = T.GetTabRect(e.Index)
 
             Dim TextBrush As New SolidBrush(TabHeaderFG)
+            Dim HeaderBrush As New SolidBrush(TabHeaderBG)
+            Dim HeaderPen As New Pen(TabHeaderBG, 1)
+            Dim BGBrush As New SolidBrush(ControlBG)
             Dim SF As New StringFormat
 
             SF.Alignment = StringAlignment.Center
             SF.LineAlignment = StringAlignment.Center
             ' Every tab is repainted on each DrawItem call, not only e.Index. The whole control is
             ' cleared to ControlBG first.
-            e.Graphics.FillRectangle(New SolidBrush(ControlBG), 0, 0, T.Width, T.Height)
+            e.Graphics.FillRectangle(BGBrush, 0, 0, T.Width, T.Height)
 
             Dim R2 As Rectangle
 
             For I = 0 To T.TabCount - 1
                 R2 = T.GetTabRect(I)
-                e.Graphics.FillRectangle(New SolidBrush(TabHeaderBG), R2)
-                e.Graphics.DrawRectangle(New Pen(TabHeaderBG, 1), R2)
+                e.Graphics.FillRectangle(HeaderBrush, R2)
+                e.Graphics.DrawRectangle(HeaderPen, R2)
                 e.Graphics.DrawString(T.TabPages(I).Text, e.Font, TextBrush, R2, SF)
             Next I
 
             TextBrush.Dispose()
+            HeaderBrush.Dispose()
+            HeaderPen.Dispose()
+            BGBrush.Dispose()
         Catch ex As Exception
 
         End Try
@@ -440,16 +446,22 @@ Public Class clsThemeNew
         Dim MenuBG As Color = Colour(ColourNamesBase.ColourNames.MenuBG)
         Dim S As ToolStripSeparator = sender
 
+        Dim BGBrush As SolidBrush
+        Dim LinePen As New Pen(SelectedRowUnfocusedFG)
+
         If MenuBG = DefaultMenuBG Then
             ' Color.Empty has ARGB 0, so this fill is fully transparent and leaves the default
             ' background visible.
-            e.Graphics.FillRectangle(New SolidBrush(System.Drawing.Color.Empty), 0, 0, S.Width, S.Height)
+            BGBrush = New SolidBrush(System.Drawing.Color.Empty)
         Else
-            e.Graphics.FillRectangle(New SolidBrush(MenuBG), 0, 0, S.Width, S.Height)
+            BGBrush = New SolidBrush(MenuBG)
         End If
+        e.Graphics.FillRectangle(BGBrush, 0, 0, S.Width, S.Height)
         ' The line runs from x=30 to Width-4 at half height. CInt rounds halves to even, so a
         ' height of 5 gives y=2 and a height of 6 gives y=3.
-        e.Graphics.DrawLine(New Pen(SelectedRowUnfocusedFG), 30, CInt(S.Height / 2), S.Width - 4, CInt(S.Height / 2))
+        e.Graphics.DrawLine(LinePen, 30, CInt(S.Height / 2), S.Width - 4, CInt(S.Height / 2))
+        BGBrush.Dispose()
+        LinePen.Dispose()
     End Sub
 
     Private Sub SetTheme(L As ListView)

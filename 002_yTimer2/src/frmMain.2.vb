@@ -286,8 +286,8 @@ Friend Class frmMain
         For Each StrID In colDelayedStart
             DelayedAlarm = cAlarms.Alarm(StrID)
             ' An alarm already restarted meanwhile, for example by Repeat, keeps its current
-            ' EndTime.
-            If Not DelayedAlarm.Running Then
+            ' EndTime, and one deleted meanwhile is skipped.
+            If DelayedAlarm IsNot Nothing AndAlso Not DelayedAlarm.Running Then
                 DelayedAlarm.EndTime = Now.Add(New TimeSpan(DelayedAlarm.Days, DelayedAlarm.Hours, DelayedAlarm.Minutes, DelayedAlarm.Seconds))
                 DelayedAlarm.Running = True
             End If
@@ -777,7 +777,7 @@ Friend Class frmMain
 
     Private Sub ListAlarms_SelectedIndexChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles ListAlarms.SelectedIndexChanged
         'show selected item
-        Dim strID As String = ListAlarms.FocusedItem.Tag
+        Dim strID As String = ListAlarms.FocusedItem?.Tag
         ' Buttons are updated before the Tag check, so they follow the selection even when no
         ' alarm is loaded.
         UpdateButtons()

@@ -142,9 +142,10 @@ Partial Friend Class frmMain
                 Application.DoEvents()
             End With
             FillList()
-            ' 900 is used when no value is stored, matching the designer default.
+            ' 900 and 5 are used when no value is stored, matching the designer defaults.
             CustomSeconds = cSettings.sGet("CustomSeconds", 900)
             txtInstantSeconds.Text = CustomSeconds
+            txtInstantMinutes.Text = cSettings.sGet("CustomMinutes", 5)
 
             If cSettings.sGet("HideOnRun", False) = True Then
                 Me.Hide()
@@ -400,12 +401,12 @@ Partial Friend Class frmMain
     ''' <summary>
     ''' Starts every queued follow-on timer when any alarm message window closes, not only the one
     ''' that queued it. Each gets a fresh end time from its countdown fields, even a specific-time
-    ''' alarm. Timers already running are left alone.
+    ''' alarm. Timers already running, or deleted since, are left alone.
     ''' </summary>
     Private Sub ClosedMsgBox()
         For Each outerForm As String In colDelayedStart
             Dim cAlarm = cAlarms.Alarm(outerForm)
-            If Not cAlarm.Running Then
+            If cAlarm IsNot Nothing AndAlso Not cAlarm.Running Then
                 cAlarm.EndTime = Now.Add(New TimeSpan(cAlarm.Days, cAlarm.Hours, cAlarm.Minutes, cAlarm.Seconds))
                 cAlarm.Running = True
             End If
@@ -908,8 +909,9 @@ Partial Friend Class frmMain
     End Sub
 
     Private Sub ListAlarms_SelectedIndexChanged(sender As Object, e As EventArgs) Handles ListAlarms.SelectedIndexChanged
-        ' FocusedItem is read, not the selection. Tag holds the alarm ID.
-        Dim tid As String = ListAlarms.FocusedItem.Tag
+        ' FocusedItem is read, not the selection. Tag holds the alarm ID. No row has focus after
+        ' the list is rebuilt.
+        Dim tid As String = ListAlarms.FocusedItem?.Tag
         UpdateButtons()
         If (tid IsNot Nothing) Then
             AlarmToForm(cAlarms.Alarm(tid))

@@ -136,6 +136,7 @@ Public Class SJScrollbar
     ''' </summary>
     Private Sub SetupBrushTint()
         Dim newtint = Color.FromArgb(90, mvarChannelColor)
+        ThumbBrush?.Dispose()
         ThumbBrush = New SolidBrush(newtint)
     End Sub
 
@@ -494,6 +495,8 @@ Public Class SJScrollbar
             e.Graphics.FillRectangle(BorderBrush, New Rectangle(0, UpArrowImage.Height, 1, Me.Height - (DownArrowImage.Height)))
             e.Graphics.FillRectangle(BorderBrush, New Rectangle(Me.Width - 1, UpArrowImage.Height, 1, Me.Height - (DownArrowImage.Height)))
             e.Graphics.FillRectangle(BGBrush, New Rectangle(1, UpArrowImage.Height, Me.Width - 2, Me.Height - (DownArrowImage.Height)))
+            BGBrush.Dispose()
+            BorderBrush.Dispose()
             DrawThumb(e)
             ' The down arrow is drawn after the thumb, so it covers any thumb or channel strip
             ' that runs past the track end.
@@ -511,6 +514,8 @@ Public Class SJScrollbar
             e.Graphics.FillRectangle(BorderBrush, New Rectangle(LeftArrowImage.Width, 0, Me.Width - RightArrowImage.Width, 1))
             e.Graphics.FillRectangle(BorderBrush, New Rectangle(LeftArrowImage.Width, Me.Height - 1, Me.Width - RightArrowImage.Width, 1))
             e.Graphics.FillRectangle(BGBrush, New Rectangle(LeftArrowImage.Width, 1, Me.Width - RightArrowImage.Width, Me.Height - 2))
+            BGBrush.Dispose()
+            BorderBrush.Dispose()
             DrawThumb(e)
             If RightArrowImage IsNot Nothing Then e.Graphics.DrawImage(RightArrowImage, New Rectangle(New Point(Me.Width - RightArrowImage.Width, 0), New Size(RightArrowImage.Width, Me.Height)))
             e.Graphics.FillRectangle(ThumbBrush, New RectangleF(0.0F, 0.0F, e.ClipRectangle.Width, e.ClipRectangle.Height))
@@ -722,8 +727,8 @@ Public Class SJScrollbar
         Dim oldval = mvarValue
 
         If Dir = ArrowDirection.Up Or Dir = ArrowDirection.Left Then
-            ' The value is clamped to 0 below and to the real range above.
-            If (mvarValue - ScrollAmount) < 0 Then mvarValue = 0 Else mvarValue -= ScrollAmount
+            ' The value is clamped to Minimum below and to the real range above.
+            If (mvarValue - ScrollAmount) < Minimum Then mvarValue = Minimum Else mvarValue -= ScrollAmount
         ElseIf Dir = ArrowDirection.Down Or Dir = ArrowDirection.Right Then
             If (mvarValue + ScrollAmount) > GetRealRange() Then mvarValue = GetRealRange() Else mvarValue += ScrollAmount
         End If
