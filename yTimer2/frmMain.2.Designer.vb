@@ -6,8 +6,8 @@ Partial Class frmMain
 		'This call is required by the Windows Form Designer.
 		InitializeComponent()
 		AddHandler Me.Load, AddressOf frmMain_Load
-		AddHandler TimerUpdate.Tick, AddressOf Timer3_Tick
-		AddHandler cmdCustomSeconds.Click, AddressOf cmdCustom_Click
+		AddHandler TimerUpdate.Tick, AddressOf TimerUpdate_Tick
+		AddHandler cmdCustomSeconds.Click, AddressOf cmdCustomSeconds_Click
 	End Sub
 	'Form overrides dispose to clean up the component list.
 	<System.Diagnostics.DebuggerNonUserCode()> Protected Overloads Overrides Sub Dispose(ByVal Disposing As Boolean)

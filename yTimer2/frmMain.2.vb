@@ -607,7 +607,7 @@ Friend Class frmMain
         TryAndExit()
     End Sub
 
-    Private Sub cmdAdd_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles cmdSave.Click
+    Private Sub cmdSave_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles cmdSave.Click
         Dim Alarm As New clsAlarm
         Try
             Alarm = FormToAlarm()
@@ -620,7 +620,7 @@ Friend Class frmMain
 
     End Sub
     ''' <summary>
-    ''' Problems are reported by throwing. cmdAdd_Click shows the message, and non-numeric
+    ''' Problems are reported by throwing. cmdSave_Click shows the message, and non-numeric
     ''' time-of-day text fails in CInt the same way. The ID comes from txtDesc.Tag, which
     ''' AlarmToForm set.
     ''' </summary>

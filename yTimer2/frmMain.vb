@@ -27,7 +27,7 @@ Partial Friend Class frmMain
     ''' </summary>
     Private colDelayedStart As New Collection
 
-    Private Sub cmdCustom_Click(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles cmdCustomSeconds.Click
+    Private Sub cmdCustomSeconds_Click(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles cmdCustomSeconds.Click
         Dim CustomSeconds As Integer
 
         'Run a custom seconds timer immediately
@@ -404,8 +404,8 @@ Partial Friend Class frmMain
     ''' alarm. Timers already running, or deleted since, are left alone.
     ''' </summary>
     Private Sub ClosedMsgBox()
-        For Each outerForm As String In colDelayedStart
-            Dim cAlarm = cAlarms.Alarm(outerForm)
+        For Each AlarmID As String In colDelayedStart
+            Dim cAlarm = cAlarms.Alarm(AlarmID)
             If cAlarm IsNot Nothing AndAlso Not cAlarm.Running Then
                 cAlarm.EndTime = Now.Add(New TimeSpan(cAlarm.Days, cAlarm.Hours, cAlarm.Minutes, cAlarm.Seconds))
                 cAlarm.Running = True
@@ -569,7 +569,7 @@ Partial Friend Class frmMain
         RunOnExit = Path.Combine(SaveToFolder, UpdateFilename)
     End Sub
 
-    Private Sub Timer3_Tick(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles TimerUpdate.Tick
+    Private Sub TimerUpdate_Tick(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles TimerUpdate.Tick
         'Silently check for update
         Try
             ' One-shot: the timer disables itself on its first tick, so the silent check runs at
@@ -754,7 +754,7 @@ Partial Friend Class frmMain
         TryAndExit()
     End Sub
 
-    Private Sub cmdAdd_Click(sender As Object, e As EventArgs) Handles cmdSave.Click
+    Private Sub cmdSave_Click(sender As Object, e As EventArgs) Handles cmdSave.Click
         Dim Alarm As New clsAlarm
         Try
             ' FormToAlarm reports bad input by throwing. The message is shown as is and nothing is
