@@ -164,20 +164,17 @@ Partial Friend Class frmMain
     End Sub
 
     Private Sub frmMain_FormClosing(ByVal eventSender As System.Object, ByVal eventArgs As System.Windows.Forms.FormClosingEventArgs) Handles Me.FormClosing
-        Dim Cancel As Boolean = eventArgs.Cancel
-        Dim UnloadMode As CloseReason = eventArgs.CloseReason
         ' Settings and timers are stored on every close attempt, including the ones turned into a
         ' hide below.
         cSettingsW.StoreWindowSettings("Main", Me)
         WriteTimers()
         ' Only a user close is cancelled and turned into a hide. Shutdown and other close reasons
         ' let the form close.
-        If UnloadMode = CloseReason.UserClosing Then
-            Cancel = True
+        If eventArgs.CloseReason = CloseReason.UserClosing Then
+            eventArgs.Cancel = True
             Me.Hide()
             Application.DoEvents()
         End If
-        eventArgs.Cancel = Cancel
     End Sub
 
     Private Sub frmMain_FormClosed(ByVal eventSender As System.Object, ByVal eventArgs As System.Windows.Forms.FormClosedEventArgs) Handles Me.FormClosed

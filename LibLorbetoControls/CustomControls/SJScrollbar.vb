@@ -563,14 +563,13 @@ Public Class SJScrollbar
         Dim CurrentY = mvarThumbTop + UpArrowImage.Height
         e.Graphics.DrawImage(ThumbTopImage, New Rectangle(1, CurrentY, Me.Width - 2, ThumbTopImage.Height))
         CurrentY = CurrentY + ThumbTopImage.Height
-        Dim Rect = New Rectangle(1, CurrentY, Me.Width - 2, SpanHeight)
         ' The top span is stretched to twice its slot, and the middle grip drawn next covers the
         ' lower half.
         e.Graphics.DrawImage(ThumbTopSpanImage, 1, CurrentY, Me.Width - 2.0F, SpanHeight * 2)
         CurrentY = CurrentY + SpanHeight
         e.Graphics.DrawImage(ThumbMiddleImageUD, New Rectangle(1, CurrentY, Me.Width - 2, ThumbMiddleImageUD.Height))
         CurrentY = CurrentY + ThumbMiddleImageUD.Height
-        Rect = New Rectangle(1, CurrentY, Me.Width - 2, SpanHeight)
+        Dim Rect = New Rectangle(1, CurrentY, Me.Width - 2, SpanHeight)
         e.Graphics.DrawImage(ThumbBottomSpanImage, Rect)
         ' The bottom cap starts half a span below the bottom span's top, so the two overlap.
         CurrentY = CurrentY + SpanHeight / 2
@@ -586,12 +585,11 @@ Public Class SJScrollbar
         Dim CurrentX = mvarThumbLeft + LeftArrowImage.Width
         e.Graphics.DrawImage(ThumbLeftImage, New Rectangle(CurrentX, 1, ThumbLeftImage.Width, Me.Height - 2))
         CurrentX = CurrentX + ThumbLeftImage.Width
-        Dim Rect = New Rectangle(CurrentX, 1, SpanWidth, Me.Height - 2)
         e.Graphics.DrawImage(ThumbLeftSpanImage, CurrentX, 1, SpanWidth * 2, Me.Height - 2.0F)
         CurrentX = CurrentX + SpanWidth
         e.Graphics.DrawImage(ThumbMiddleImageLR, New Rectangle(CurrentX, 1, ThumbMiddleImageLR.Width, Me.Height - 2))
         CurrentX = CurrentX + ThumbMiddleImageLR.Width
-        Rect = New Rectangle(CurrentX, 1, SpanWidth, Me.Height - 2)
+        Dim Rect = New Rectangle(CurrentX, 1, SpanWidth, Me.Height - 2)
         e.Graphics.DrawImage(ThumbRightSpanImage, Rect)
         CurrentX = CurrentX + SpanWidth / 2
         e.Graphics.DrawImage(ThumbRightImage, New Rectangle(CurrentX, 1, SpanWidth, Me.Height - 2))
@@ -759,8 +757,6 @@ Public Class SJScrollbar
 
     Private Sub MoveThumbUD(Y As Integer)
         Dim RealRange = GetRealRange()
-        Dim TrackHeight = GetTrackHeight()
-        Dim ThumbHeight = GetThumbHeight()
         Dim OffsetPoint = mvarClickPoint
         Dim PixelRange = GetPixelRangeHeight()
 
@@ -796,8 +792,6 @@ Public Class SJScrollbar
     End Sub
     Private Sub MoveThumbLR(X As Integer)
         Dim RealRange = GetRealRange()
-        Dim TrackWidth = GetTrackWidth()
-        Dim ThumbWidth = GetThumbWidth()
         Dim OffsetPoint = mvarClickPoint
         Dim PixelRange = GetPixelRangeWidth()
 
